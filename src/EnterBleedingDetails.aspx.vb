@@ -22,7 +22,7 @@ Partial Class BloodBank_EnterBleedingDetails
             initializeData()
             LoadMandatoryFields()
             Dim dt As New DataTable
-            If Val(Request("EditVal")) <> 0 Then
+            If Val(Request("EditVal")) = 0 Then
                 dt = New BloodBankBLL().GetDefaultLabTechnician(Trim(Session("UserCode")))
                 txtExpairyDate.Value = New BloodBankBLL().getExpairyDateForBag(Int32.Parse(Request("ScreeningCode")))
                 If dt.Rows.Count > 0 Then
@@ -50,7 +50,7 @@ Partial Class BloodBank_EnterBleedingDetails
     Function CheckSegmentnduplication() As Boolean
         Dim bltbbal As New BloodBankBLL
         Dim ChkBillexists As Object
-        ChkBillexists = bltbbal.ConfirmWhetherSegementNumExists(txtSegno.Value.Trim.ToUpper, Trim(Session("HoCode")), "")
+        ChkBillexists = bltbbal.ConfirmWhetherSegementNumExists(txtSegno.Value.Trim.ToUpper, Trim(Session("HoCode")), hidEditval.Value.Trim)
 
         If Len(ChkBillexists.ToString.Trim) > 0 Then
             If ChkBillexists.ToString.Trim = "Y" Then
@@ -286,10 +286,8 @@ Partial Class BloodBank_EnterBleedingDetails
                 End If
                 If Not IsDBNull(dtBleedingDetails.Rows(0)("BTC_TYPECODE")) Then
                     hidBleedingType.Value = dtBleedingDetails.Rows(0)("BTC_TYPECODE")
-                    hidbldbycode.Value = dtBleedingDetails.Rows(0)("BTC_TYPECODE")
                 Else
                     hidBleedingType.Value = ""
-                    hidbldbycode.Value = ""
                 End If
             End If
             'End of load bleeding type
@@ -652,6 +650,21 @@ Partial Class BloodBank_EnterBleedingDetails
             resultHtml = htmlinsert
 
             Return resultHtml.ToString
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+    <WebMethod()> _
+    Public Shared Function GetCodeList(Kind As String, Prefix As String) As List(Of Dictionary(Of String, String))
+        Dim _genFun As New GenFunction
+        Dim result As New List(Of Dictionary(Of String, String))
+        Try
+            _genFun.CheckSession()
+            Dim dt As DataTable = New BloodBankBLL().GetCodeList(Kind, Prefix, Trim(HttpContext.Current.Session("HoCode")))
+            For Each row As DataRow In dt.Rows
+                result.Add(New Dictionary(Of String, String) From {{"Code", Trim(row("CODE"))}, {"Name", Trim(row("NAME"))}})
+            Next
+            Return result
         Catch ex As Exception
             Return Nothing
         End Try

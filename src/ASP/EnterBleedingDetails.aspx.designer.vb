@@ -9,6 +9,7 @@ Imports System.Web.UI.WebControls
 Namespace ASP
     Public Class bloodbank_enterbleedingdetails_aspx
         Inherits Global.BloodBank_EnterBleedingDetails
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
         Private Shared __stringResource As Object
@@ -979,7 +980,7 @@ Namespace ASP
             UPDpanel = ctrl
             ctrl.ContentTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf Me.__BuildControl__control10))
             ctrl.ID = "UPDpanel"
-            CType(ctrl, IAttributeAccessor).SetAttribute("style", "width: 100%; height: 100%; box-sizing: border-box;")
+            TryCast(CObj(ctrl), IAttributeAccessor)?.SetAttribute("style", "width: 100%; height: 100%; box-sizing: border-box;")
             Return ctrl
         End Function
 
