@@ -57,7 +57,7 @@ INSERT INTO screening (id, donor_id, screening_date, max_blood_drawn, approved_d
 
 INSERT INTO bleeding (id, screening_id, donor_id, bag_no, bleeded_date, bleeded_by, user_code, rack_code, type_code,
                       bag_type_code, duration_min, duration_sec, segment_no, lot_no, cpda, volume, ho_code) VALUES
-    (1, 2, 2, '00000001', (current_date - 5) + time '10:15:00', 'LT1', 'admin', 'R1', 'TY1',
+    (1, 2, 2, '00000001', (current_date - 5) + time '10:15:00', 'LT2', 'admin', 'R1', 'TY1',
      'BG1', 5, 30, 'SEG001', 'LOT-A1', 'CPDA-1', 450, 'HO1');
 
 SELECT setval(pg_get_serial_sequence('donor', 'id'), (SELECT max(id) FROM donor)),

@@ -75,8 +75,13 @@ Public Class Site
     End Function
 
     Public Function SelectedOption(id As String) As String
-        Dim list = Regex.Match(Html, "<select[^>]*\bid=""" & id & """[\s\S]*?</select>").Value
-        Return Regex.Match(list, "<option[^>]*selected=""selected""[^>]*value=""([^""]*)""").Groups(1).Value
+        Return ChosenOption(Regex.Match(Html, "<select[^>]*\bid=""" & id & """[\s\S]*?</select>").Value)
+    End Function
+
+    Private Shared Function ChosenOption(list As String) As String
+        Dim chosen = Regex.Match(list, "<option[^>]*selected=""selected""[^>]*>")
+        If Not chosen.Success Then chosen = Regex.Match(list, "<option[^>]*>")
+        Return Attribute(chosen.Value, "value")
     End Function
 
     Private Sub ReadFields(markup As String)
@@ -91,9 +96,7 @@ Public Class Site
             End If
         Next
         For Each list As Match In Regex.Matches(markup, "<select\b[^>]*name=""([^""]+)""[^>]*>([\s\S]*?)</select>")
-            Dim chosen = Regex.Match(list.Groups(2).Value, "<option[^>]*selected=""selected""[^>]*value=""([^""]*)""")
-            If Not chosen.Success Then chosen = Regex.Match(list.Groups(2).Value, "<option[^>]*value=""([^""]*)""")
-            Fields(list.Groups(1).Value) = chosen.Groups(1).Value
+            Fields(list.Groups(1).Value) = ChosenOption(list.Groups(2).Value)
         Next
         For Each area As Match In Regex.Matches(markup, "<textarea\b[^>]*name=""([^""]+)""[^>]*>([\s\S]*?)</textarea>")
             Fields(area.Groups(1).Value) = WebUtility.HtmlDecode(area.Groups(2).Value)
