@@ -20,7 +20,7 @@ Public Class Site
     Public Sub New(Optional signIn As Boolean = True)
         _client = New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer()}) With {.BaseAddress = New Uri(BaseUrl)}
         If signIn Then
-            Dim answer = _client.GetAsync("/Login.aspx?UserCode=admin&HoCode=HO1&OutletCode=OU1&ReturnUrl=/").Result
+            _client.GetAsync("/Login.aspx?UserCode=admin&HoCode=HO1&OutletCode=OU1&ReturnUrl=/").Wait()
         End If
     End Sub
 
