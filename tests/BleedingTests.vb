@@ -103,7 +103,7 @@ Public Class BleedingTests
     <Fact>
     Public Sub InsertEntrySavesTheBleedingWithItsConsumptionAndLowersTheStock()
         Dim site As New Site()
-        Dim bagNo = CStr(Site.Scalar("SELECT lpad((max(bag_no::int) + 1)::text, 8, '0') FROM bleeding"))
+        Dim bagNo = Site.NextBagNo()
         Dim answer = site.PageMethod("InsertEntry", Consumed("1", "1", bagNo, AntiA, AntiB, CopperSulphate))
         Assert.Equal("Success", answer.GetProperty("success").GetString())
         Dim bleeding = CInt(Site.Scalar("SELECT id FROM bleeding WHERE bag_no = $1 AND donor_id = 1 AND screening_id = 1 AND bleeded_by = 'LT1' AND duration_min = 5 AND duration_sec = 30", bagNo))

@@ -7,10 +7,6 @@ Public Class FormTests
         Return Date.Today.AddDays(days).ToString("dd/MM/yyyy", CultureInfo.InvariantCulture)
     End Function
 
-    Private Shared Function NextBagNo() As String
-        Return CStr(Site.Scalar("SELECT lpad((max(bag_no::int) + 1)::text, 8, '0') FROM bleeding"))
-    End Function
-
     <Fact>
     Public Sub NewFormShowsTheDonorTheScreeningAndTheDefaults()
         Dim site As New Site()
@@ -30,7 +26,7 @@ Public Class FormTests
         Assert.Equal("TY1", site.InputValue("hidBleedingType"))
         Assert.Equal("Anil Kumar", site.InputValue("txtBleedingBy"))
         Assert.Equal("LT1", site.InputValue("hidBleededBy"))
-        Assert.Equal(NextBagNo(), site.InputValue("txtBagNo"))
+        Assert.Equal(Site.NextBagNo(), site.InputValue("txtBagNo"))
         Assert.Contains(" (Automatic)</span>", html)
         Assert.StartsWith(Today() & " ", site.InputValue("txtBleedingDate"))
         Assert.Equal(Today(35), site.InputValue("txtExpairyDate"))
@@ -70,7 +66,7 @@ Public Class FormTests
             {"txtBagNo", "777"}, {"txtBleedingDate", "01/01/2020 01:00:00 AM"}, {"txtBleedingBy", "Beena Joseph"},
             {"hidBleededBy", "LT2"}, {"txtRack", "Rack B2"}, {"txtBleedingType", "Apheresis"}, {"txtBagType", "Double Bag 450 ml"},
             {"ddlMin", "04"}, {"ddlSec", "10"}, {"txtSegno", "S-9"}, {"txtLotno", "L-9"}})
-        Assert.Equal(NextBagNo(), site.InputValue("txtBagNo"))
+        Assert.Equal(Site.NextBagNo(), site.InputValue("txtBagNo"))
         Assert.StartsWith(Today() & " ", site.InputValue("txtBleedingDate"))
         Assert.Equal("Anil Kumar", site.InputValue("txtBleedingBy"))
         Assert.Equal("LT1", site.InputValue("hidBleededBy"))

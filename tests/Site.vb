@@ -65,9 +65,9 @@ Public Class Site
 
     ''' <summary>The value attribute of the input with that id in the last page or panel.</summary>
     Public Function InputValue(id As String) As String
-        Dim tag = Regex.Match(Html, "<input[^>]*\bid=""" & id & """[^>]*>")
-        Assert.True(tag.Success, "no input " & id)
-        Return WebUtility.HtmlDecode(Regex.Match(tag.Value, "\bvalue=""([^""]*)""").Groups(1).Value)
+        Dim tag = InputTag(id)
+        Assert.True(tag <> "", "no input " & id)
+        Return If(Attribute(tag, "value"), "")
     End Function
 
     Public Function InputTag(id As String) As String
@@ -127,6 +127,11 @@ Public Class Site
     Private Shared Function Attribute(tag As String, name As String) As String
         Dim found = Regex.Match(tag, "\b" & name & "=""([^""]*)""")
         Return If(found.Success, WebUtility.HtmlDecode(found.Groups(1).Value), Nothing)
+    End Function
+
+    ''' <summary>The bag number the next new bleeding gets, in 8 digits.</summary>
+    Public Shared Function NextBagNo() As String
+        Return CStr(Scalar("SELECT lpad((max(bag_no::int) + 1)::text, 8, '0') FROM bleeding"))
     End Function
 
     Public Shared Function Scalar(sql As String, ParamArray values As Object()) As Object
