@@ -562,6 +562,8 @@ Partial Class BloodBank_EnterBleedingDetails
             End If
 
         Catch ex As Exception
+            _genFun.RunScript(Me, "ShowError('Error','Failed to load consumption data !')", True)
+            _genFun.AddToLogFile("Method : " & Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
         End Try
     End Sub
 
@@ -575,11 +577,11 @@ Partial Class BloodBank_EnterBleedingDetails
         Dim _genFun As New GenFunction
         Dim objIndBll As New IndentBLL
         Dim resultHtml As String
-        Dim ItQty As Double
+        Dim ItQty As Decimal
 
         Dim htmlinsert As String = ""
         Dim slno As Integer = 0
-        Dim QtyReq As Double = 0
+        Dim QtyReq As Decimal = 0
         Dim looseqty As Integer = 0
         Dim intqty As Integer = 0
 
@@ -638,7 +640,7 @@ Partial Class BloodBank_EnterBleedingDetails
                         htmlinsert = htmlinsert & "<input type='hidden' id='hdnConspPack' runat='server' value='" & EncodeText(IIf(IsDBNull(dtItemDetails.Rows(i)("ITN_PACK")), 0, dtItemDetails.Rows(i)("ITN_PACK"))) & "'>"
                         htmlinsert = htmlinsert & "<input type='hidden' id='hdnConspBrk' runat='server' value='" & EncodeText(IIf(IsDBNull(dtItemDetails.Rows(i)("ITC_BREAKABLE")), "N", dtItemDetails.Rows(i)("ITC_BREAKABLE"))) & "'>"
                         htmlinsert = htmlinsert & "<input type='hidden' id='hdnConspBrkQty' runat='server' value='" & EncodeText(IIf(IsDBNull(dtItemDetails.Rows(i)("ITN_BREAKQTY")), 0, dtItemDetails.Rows(i)("ITN_BREAKQTY"))) & "'>"
-                        htmlinsert = htmlinsert & "<input type='hidden' id='hdnConspQty' runat='server' value='" & QtyReq & "'>"
+                        htmlinsert = htmlinsert & "<input type='hidden' id='hdnConspQty' runat='server' value='" & QtyReq.ToString("G29") & "'>"
                         htmlinsert = htmlinsert & "</td>"
                         htmlinsert = htmlinsert & "</tr>"
                         Exit For
@@ -875,6 +877,7 @@ Partial Class BloodBank_EnterBleedingDetails
             End If
 
         Catch ex As Exception
+            _genFun.AddToLogFile("Method : " & Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
             Return Nothing
         End Try
     End Function

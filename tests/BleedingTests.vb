@@ -70,8 +70,14 @@ Public Class BleedingTests
     Public Sub ItemDetailsTakeTheOldestBatchesFirst()
         Dim site As New Site()
         Dim rows = site.PageMethod("getItemDetails", New With {.Code = "IT002", .Qty = "3", .OuCode = "OU1"}).GetString()
-        Assert.Matches("B201[\s\S]*id='hdnConspQty' runat='server' value='2'[\s\S]*B202[\s\S]*id='hdnConspQty' runat='server' value='1'", rows)
+        Assert.Matches("B201[\s\S]*id='hdnConspQty' runat='server' value='2.0'[\s\S]*B202[\s\S]*id='hdnConspQty' runat='server' value='1'", rows)
         Assert.Equal("NoData", site.PageMethod("getItemDetails", New With {.Code = "IT004", .Qty = "1", .OuCode = "OU1"}).GetString())
+        ' Loose counts follow the point (1.10 is one whole and ten loose), and what is left to take is counted exactly.
+        Site.Scalar("INSERT INTO stock_batch (item_code, doc_no, doc_type, slno, ou_code, expiry_date, qty, loose, pur_type, breakable, break_qty) VALUES " &
+                    "('IT004', 'GRN7001', 'GRN', 1, 'OU7', '2027-01-31', 0, 1, 'N', 'Y', 20), ('IT004', 'GRN7002', 'GRN', 1, 'OU7', '2027-02-28', 0, 3, 'N', 'Y', 20), " &
+                    "('IT004', 'GRN7003', 'GRN', 1, 'OU7', '2027-03-31', 1, 10, 'N', 'Y', 20) ON CONFLICT DO NOTHING")
+        rows = site.PageMethod("getItemDetails", New With {.Code = "IT004", .Qty = "1.5", .OuCode = "OU7"}).GetString()
+        Assert.Matches("id='hdnConspQty' runat='server' value='0.1'[\s\S]*id='hdnConspQty' runat='server' value='0.3'[\s\S]*id='hdnConspQty' runat='server' value='1.10'", rows)
         Dim stranger As New Site(signIn:=False)
         Assert.Equal(JsonValueKind.Null, stranger.PageMethod("getItemDetails", New With {.Code = "IT002", .Qty = "3", .OuCode = "OU1"}).ValueKind)
     End Sub
