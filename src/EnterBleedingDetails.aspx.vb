@@ -47,13 +47,13 @@ Partial Class BloodBank_EnterBleedingDetails
             End If
         End If
     End Sub
-    Function CheckSegmentnduplication() As Boolean
+    Function CheckSegmentDuplication() As Boolean
         Dim bltbbal As New BloodBankBLL
-        Dim ChkBillexists As Object
-        ChkBillexists = bltbbal.ConfirmWhetherSegementNumExists(txtSegno.Value.Trim.ToUpper, Trim(Session("HoCode")), hidEditval.Value.Trim)
+        Dim ChkSegmentExists As Object
+        ChkSegmentExists = bltbbal.ConfirmWhetherSegementNumExists(txtSegno.Value.Trim.ToUpper, Trim(Session("HoCode")), hidEditval.Value.Trim)
 
-        If Len(ChkBillexists.ToString.Trim) > 0 Then
-            If ChkBillexists.ToString.Trim = "Y" Then
+        If Len(ChkSegmentExists.ToString.Trim) > 0 Then
+            If ChkSegmentExists.ToString.Trim = "Y" Then
                 RunScript("ShowError('Warning','Entered Segment Number Already Exists');")
                 txtSegno.Focus()
                 Return False
@@ -325,8 +325,7 @@ Partial Class BloodBank_EnterBleedingDetails
             Exit Sub
         Else
 
-            Dim returnvaluefrmExistsdoc As Boolean = CheckSegmentnduplication()
-            If returnvaluefrmExistsdoc = False Then
+            If CheckSegmentDuplication() = False Then
                 Exit Sub
             End If
             _genFun.RunScript(Me, "$('#btGetConsumption').click();", True)
@@ -707,8 +706,8 @@ Partial Class BloodBank_EnterBleedingDetails
         Dim strDocDate As String
         Dim strEdit As String
         Dim strBagNo As String
-        Dim time As String
-        Dim time1 As String
+        Dim Min As String
+        Dim Sec As String
         Dim ScreeningCode As String
         Dim BleededBy As String
         Dim Rack As String
@@ -724,8 +723,8 @@ Partial Class BloodBank_EnterBleedingDetails
                 strDocDate = item("BleedingDate")
                 strEdit = item("Editval")
                 strBagNo = item("BagNo")
-                time = item("Min")
-                time1 = item("Sec")
+                Min = item("Min")
+                Sec = item("Sec")
                 ScreeningCode = item("ScreeningCode")
                 BleededBy = item("BleededBy")
                 Rack = item("Rack")
@@ -829,9 +828,6 @@ Partial Class BloodBank_EnterBleedingDetails
                     End If
                 End If
             End If
-
-            Dim Min = time
-            Dim Sec = time1
 
             Dim BleedingInfo As New BloodBankBleedingInfoDto
             BleedingInfo.BleedingCode = Nothing
