@@ -320,7 +320,6 @@ Partial Class BloodBank_EnterBleedingDetails
 
     End Sub
     Protected Sub btnRegistration_ServerClick(sender As Object, e As EventArgs) Handles btnRegistration.ServerClick
-        Dim GF As New GenFunction
         If validateData() = True Then
             Exit Sub
         Else
@@ -469,14 +468,12 @@ Partial Class BloodBank_EnterBleedingDetails
         Try
 
             Dim objBbbll As New BloodBankBLL
-            Dim dtBloodGroup As New DataTable
             If txtRejectReason.Value = "" Then
                 _genFun.RunScript(Me, "ShowError('Warning','Please enter reject reason')", True)
                 txtRejectReason.Focus()
                 Exit Sub
             End If
             Dim RejInfo As New BloodBankBleedingInfoDto
-            Dim gnv As New GenFunction
             RejInfo.RejectReason = txtRejectReason.Value
             RejInfo.RejectUser = HttpContext.Current.Session("Usercode")
             RejInfo.ScreeningCode = txtScreeningCode.Value.Trim
@@ -675,14 +672,7 @@ Partial Class BloodBank_EnterBleedingDetails
         Dim BBbll As New BloodBankBLL
         Dim _genFun As New GenFunction
 
-        Dim IndBll As New IndentBLL
         Dim ConspDto As New ReagentConsumptionDto
-
-        Dim csInfo As System.Collections.Generic.List(Of ReagentItemConsumptionDto) = New List(Of ReagentItemConsumptionDto)
-        Dim path As String = System.Environment.GetCommandLineArgs()(0)
-
-        Dim ProcName As String = System.IO.Path.GetFileName(path)
-        Dim pageObj As New BloodBank_EnterBleedingDetails
         Dim conspAmt As Double
         Dim consQty As String()
         Dim BreakableVal As String
